@@ -3,10 +3,10 @@ Public Class frmShowMsg
     Dim Y As Integer = 0
     Private Sub frmShowMsg_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' Taken from the screen holding the form so the taskbar stays uncovered; read once, so
-        ' every later tick uses these sizes.
-        X = System.Windows.Forms.Screen.GetWorkingArea(Me).Width
-        Y = System.Windows.Forms.Screen.GetWorkingArea(Me).Height
-        ' Starts one full height below the working area. Example: height 1080, form 93: top at
+        ' every later tick uses its right and bottom edges.
+        X = System.Windows.Forms.Screen.GetWorkingArea(Me).Right
+        Y = System.Windows.Forms.Screen.GetWorkingArea(Me).Bottom
+        ' Starts one full height below the working area. Example: bottom 1080, form 93: top at
         ' 1173, sliding up stops near 987.
         Me.Location = New System.Drawing.Point(X - Me.Width, Y + Me.Height)
         Timer1.Enabled = True
@@ -57,6 +57,7 @@ Public Class frmShowMsg
         Dim Y2 As Single = 100
         gr = CreateGraphics()
         gr.DrawLine(myPen, X1, Y1, X2, Y2)
+        gr.Dispose()
         myPen.Dispose()
     End Sub
     Public Sub DrawLineFloat2()
@@ -68,6 +69,7 @@ Public Class frmShowMsg
         Dim Y2 As Single = 100
         gr = CreateGraphics()
         gr.DrawLine(myPen, X1, Y1, X2, Y2)
+        gr.Dispose()
         myPen.Dispose()
     End Sub
 
@@ -75,6 +77,7 @@ Public Class frmShowMsg
         Dim myPen As New Pen(Drawing.Color.Black, 3)
         Dim myRectangle As New Rectangle(0, 0, 200, 200)
         e.Graphics.DrawRectangle(myPen, myRectangle)
+        myPen.Dispose()
     End Sub
     Public Sub DrawRectangleInt(ByVal e As System.Windows.Forms.PaintEventArgs)
         Dim myPen As New Pen(Drawing.Color.Black, 3)
@@ -83,6 +86,7 @@ Public Class frmShowMsg
         Dim rectWidth As Integer = 200
         Dim rectHeight As Integer = 200
         e.Graphics.DrawRectangle(myPen, rectX, rectY, rectWidth, rectHeight)
+        myPen.Dispose()
     End Sub
 
 End Class

@@ -25,11 +25,11 @@ Public Class NoticeTests
             Assert.EndsWith("blocked for your safety", form.Text)
             Assert.Equal(New Size(363, 93), CType(form.Controls(0), PictureBox).Image.Size)
             form.Show()
-            Assert.Equal(New Point(area.Width - form.Width, area.Height + form.Height), form.Location)
+            Assert.Equal(New Point(area.Right - form.Width, area.Bottom + form.Height), form.Location)
             Pump(2000)
-            Dim target As Integer = area.Height - form.Height
+            Dim target As Integer = area.Bottom - form.Height
             Assert.InRange(form.Location.Y, target - 3, target)
-            Assert.Equal(area.Width - form.Width, form.Location.X)
+            Assert.Equal(area.Right - form.Width, form.Location.X)
         End Using
     End Sub
 
